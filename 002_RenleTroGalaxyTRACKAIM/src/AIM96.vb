@@ -833,10 +833,10 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   ''' When the Uri param is NOT validated by Regex
   ''' </exception>
   Public Shared Shadows Function ParseTagEncodingURI(ByVal Uri As String) As AIM96
-    ' This test is unanchored and case-sensitive, so any input that contains "aim-96" gets the
-    ' full prefix prepended before matching.
-    If Text.RegularExpressions.Regex.IsMatch(Uri, UriTagType & ".*") Then _
-      Uri = UriRegexPatternPrefix & Uri
+    ' A short form ("aim-96:...") gets the MelleLio tag prefix, so the full pattern below judges
+    ' both forms.
+    If Text.RegularExpressions.Regex.IsMatch(Uri, UriRegexPatternTagShort) Then _
+      Uri = UriMelleLioTagTypePrefix & Uri
     ' The prefix matches without regard to case, but the body is case-sensitive.
     Dim m As Text.RegularExpressions.Match = _
         Text.RegularExpressions.Regex.Match(Uri, AIM96.UriRegexPatternTag)

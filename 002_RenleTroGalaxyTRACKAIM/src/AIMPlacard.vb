@@ -226,9 +226,8 @@ Public Class AIMPlacard : Inherits MelleLio.MelleLioTag
     End Function
 
     Public Shared Function ParseTagEncodingURI(ByVal Uri As String) As AIMPlacard
-        ' This test is not anchored, so any text containing the short form gets the prefix. The
-        ' anchored check below still decides validity.
-        If System.Text.RegularExpressions.Regex.IsMatch(Uri, UriTagType & ":" & UriRegexPatternTagBody) Then
+        ' Only the short form gets the prefix; the anchored check below still decides validity.
+        If System.Text.RegularExpressions.Regex.IsMatch(Uri, UriRegexPatternTagShort) Then
             Uri = UrnPrefixEx & ":" & Uri
         End If
         'Check to ensure we've gotten a valid URI to parse

@@ -587,5 +587,21 @@ Public Class DatabaseLookup
 		' Runs once, on first use of the type; if the license check throws, type
 		' initialization fails and no instance can be used.
 		LicenseManager.Validate(GetType(DatabaseLookup))
+		AllTables = New SortedList(Of String, String)
+		AllTables.Add("Colors", CreateColorTableCommand)
+		AllTables.Add("PartDetail", CreatePartDetailTableCommand)
+		AllTables.Add("ProcessCodes", CreateProcessCodesTableCommand)
+	End Sub
+
+	''' <summary>
+	''' Lookups query the host SQL Server through HostConnectionString first and fall back to
+	''' the local cache, which lives with its version file in HostControl.GetCommonAppDataPath().
+	''' </summary>
+	Public Sub New(HostConnectionString As String)
+		mHostConnectionString = HostConnectionString
+		LocalCopyDbFile = Path.Combine(HostControl.GetCommonAppDataPath(), HostCacheDB)
+		LocalCopyDbVersionFile = Path.Combine(HostControl.GetCommonAppDataPath(), "HostCacheVersion.txt")
+		LocalCopyConnectionString = "Data Source=" & LocalCopyDbFile
+		CheckDBVersion()
 	End Sub
 End Class
