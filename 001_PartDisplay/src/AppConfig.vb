@@ -22,7 +22,7 @@ Public Class AppConfig
     Public Property ImagePath As String
 
     Public Sub SetDefaults()
-        Me.InstalledResourceCode = "100"
+        Me.InstalledResourceCode = String.Empty
         Me.VerboseLoggingEnabled = False
         Me.RG900_SerialNumber = ""
         Me.RG900_TxPower_dBm = DEFAULT_TX_POWER_DBM

@@ -57,7 +57,7 @@ Public Class frmMain
         Me.InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Bootstrap.AppStartup.SetForm(Me)
+        Bootstrap.AppStartup.StandardInitialize(Me)
 
     End Sub
 

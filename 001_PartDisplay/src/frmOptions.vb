@@ -70,9 +70,9 @@ Public Class frmOptions
     End Sub
 
     Private Sub btnSetNewPassword_Click(sender As Object, e As EventArgs) Handles btnSetNewPassword.Click
-        If Security.EncryptStringMD5(txtCurrentPassword.Text) = App.Configuration.InstalledResourceCode Then
+        If Security.EncryptStringSHA256(txtCurrentPassword.Text) = App.Configuration.InstalledResourceCode Then
             If txtNewPassword1.Text = txtNewPassword2.Text Then
-                App.Configuration.InstalledResourceCode = Security.EncryptStringMD5(txtNewPassword1.Text)
+                App.Configuration.InstalledResourceCode = Security.EncryptStringSHA256(txtNewPassword1.Text)
                 App.Configuration.Write()
                 txtCurrentPassword.Text = Nothing
                 txtNewPassword1.Text = Nothing

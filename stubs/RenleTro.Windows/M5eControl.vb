@@ -71,13 +71,10 @@ Namespace RenleTro.RFID.ThingMagic
             End Get
         End Property
 
-        ''' <summary>True only while running and connected with no read going on or asked for; False when not running.</summary>
+        ''' <summary>True while the reader runs in the Idle state: connected, not yet reading.</summary>
         Public ReadOnly Property IsIdle As Boolean
             Get
-                SyncLock mLock
-                    Return IsRunning AndAlso mConnected AndAlso Not mStopRequested AndAlso
-                           Not mReadWanted AndAlso mState <> CtrlState.ReadingTag
-                End SyncLock
+                Return IsRunning AndAlso mState = CtrlState.Idle
             End Get
         End Property
 
