@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports Part_Display
 
 ''' <summary>
 ''' Drives the station program as its own code joins it: private handlers and fields by name, the
@@ -11,14 +12,16 @@ Public Class Station
   Implements IDisposable
 
   Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-  Private ReadOnly mConfigFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "RenleTro", "Part Display", "Station.config")
-  Private ReadOnly mConfigText As String
+  ''' <summary>Station.config as the machine had it before any test, read before the program's App reads (and may create) it.</summary>
+  Public Shared ReadOnly ConfigFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
+    GetType(App).Assembly.GetCustomAttribute(Of AssemblyCompanyAttribute)().Company, GetType(App).Assembly.GetCustomAttribute(Of AssemblyProductAttribute)().Product, "Station.config")
+  Private Shared ReadOnly mConfigText As String = If(File.Exists(ConfigFile), File.ReadAllText(ConfigFile), Nothing)
   Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "station-" & Guid.NewGuid().ToString("N"))
   Public ReadOnly FieldFile As String = Path.Combine(Folder, "field.txt")
 
   Public Sub New()
     Licence.UseDesignTimeContext()
-    If File.Exists(mConfigFile) Then mConfigText = File.ReadAllText(mConfigFile)
+    App.Configuration.SetDefaults()
     Directory.CreateDirectory(Folder)
     Environment.SetEnvironmentVariable("RG900_FIELD", FieldFile)
   End Sub
@@ -66,9 +69,39 @@ Public Class Station
     Return Condition()
   End Function
 
+  Public Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
+    Return CType(Parent.Controls.Find(Name, True).Single(), T)
+  End Function
+
+  ''' <summary>
+  ''' Runs Click and answers, one step each, the modal dialogs that come to the top meanwhile, as
+  ''' a user would. Returns what was answered: each dialog's type name, or a message box's text.
+  ''' </summary>
+  Public Shared Function ClickThroughDialogs(ByVal Click As Action, ByVal ParamArray Steps As Action(Of Form)()) As List(Of String)
+    Dim answered As New List(Of String)
+    Dim waiting As New Queue(Of Action(Of Form))(Steps)
+    Dim last As Form = Nothing
+    Using timer As New Timer() With {.Interval = 100}
+      AddHandler timer.Tick,
+        Sub()
+          Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+          If top Is Nothing OrElse top Is last OrElse waiting.Count = 0 Then Return
+          last = top
+          Dim message As Control = top.Controls.Find("lblMessage", True).FirstOrDefault()
+          answered.Add(If(message IsNot Nothing, message.Text, top.GetType().Name))
+          ' Posted, so a dialog that this step opens runs outside the timer's tick.
+          top.BeginInvoke(waiting.Dequeue(), top)
+        End Sub
+      timer.Start()
+      Click()
+    End Using
+    Return answered
+  End Function
+
   Public Sub Dispose() Implements IDisposable.Dispose
+    RenleTro.Logger.AppLogger.Clear()
     Environment.SetEnvironmentVariable("RG900_FIELD", Nothing)
-    If mConfigText Is Nothing Then File.Delete(mConfigFile) Else File.WriteAllText(mConfigFile, mConfigText)
+    If mConfigText Is Nothing Then File.Delete(ConfigFile) Else File.WriteAllText(ConfigFile, mConfigText)
     Directory.Delete(Folder, True)
   End Sub
 
