@@ -85,12 +85,21 @@ Public Class Station
       AddHandler timer.Tick,
         Sub()
           Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
-          If top Is Nothing OrElse top Is last OrElse waiting.Count = 0 Then Return
+          If top Is Nothing OrElse top Is last Then Return
           last = top
           Dim message As Control = top.Controls.Find("lblMessage", True).FirstOrDefault()
           answered.Add(If(message IsNot Nothing, message.Text, top.GetType().Name))
-          ' Posted, so a dialog that this step opens runs outside the timer's tick.
-          top.BeginInvoke(waiting.Dequeue(), top)
+          ' Posted, so a dialog that this step opens runs outside the timer's tick. A dialog beyond
+          ' the script, or one that its step does not fit, is closed, so it cannot hold the test.
+          Dim answer As Action(Of Form) = If(waiting.Count > 0, waiting.Dequeue(), Nothing)
+          top.BeginInvoke(Sub()
+                            Try
+                              answer(top)
+                            Catch ex As Exception
+                              answered.Add(ex.Message)
+                              top.Close()
+                            End Try
+                          End Sub)
         End Sub
       timer.Start()
       Click()
