@@ -31,6 +31,9 @@ Namespace System.Data.SqlServerCe
 			result("Data Source") = DataSourceOf(connectionString)
 			result("Version") = "3"
 			result("FailIfMissing") = "True"
+			' Mono 6.8's WCF client leaves an ambient System.Transactions transaction on the thread
+			' after each call, never completed; enlisted in it, SQLite would never commit.
+			result("Enlist") = "False"
 			Return result.ConnectionString
 		End Function
 	End Module
