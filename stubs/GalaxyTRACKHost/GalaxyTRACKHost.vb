@@ -7,7 +7,7 @@
 ''' its caller key (see CallerKey). Calls that report to the host (status, observation, log-off)
 ''' from a station that is not logged on are refused with a StationReply whose IsError is True.
 ''' </summary>
-<ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Single)>
+<ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Single, UseSynchronizationContext:=False)>
 Public Class GalaxyTRACKHost
   Implements IGalaxyTRACKHostContract, IDisposable
 
@@ -59,7 +59,9 @@ Public Class GalaxyTRACKHost
 
   ''' <summary>
   ''' Stops listening. Like a restarted server, the host then knows no station as logged on; the
-  ''' statuses and observations received so far stay readable.
+  ''' statuses and observations received so far stay readable. Under Mono 6.8 a connection the
+  ''' host accepted but has not yet answered when it closes is left open and unanswered, and its
+  ''' caller waits with no timeout: close the host while its stations are idle.
   ''' </summary>
   Public Sub Close()
     If mServiceHost Is Nothing Then Return
