@@ -28,16 +28,6 @@ Public Class HostLinkTests
     Return port
   End Function
 
-  ''' <summary>Polls Condition until it holds, for at most five seconds.</summary>
-  Private Shared Function WaitFor(ByVal Condition As Func(Of Boolean)) As Boolean
-    Dim clock As Stopwatch = Stopwatch.StartNew()
-    Do
-      If Condition() Then Return True
-      If clock.ElapsedMilliseconds > 5000 Then Return False
-      Thread.Sleep(20)
-    Loop
-  End Function
-
   Private Shared Function TagHex(ByVal Serial As Integer) As String
     Return New AIM96(AIM96.FilterValues.Pallet, AIM96.ProcessCodes.Painted, 1, 123456, 7, 12, "2015-3-7", Serial).GetHexStringFull()
   End Function
@@ -63,7 +53,7 @@ Public Class HostLinkTests
         link.SetStationStatus(True, True, False)
         Assert.True(link.LogTagObservation(Observation(4242)))
 
-        Assert.True(WaitFor(Function() host.Observations.Count = 1 AndAlso
+        Assert.True(Station.WaitFor(Function() host.Observations.Count = 1 AndAlso
                               host.StationStatuses.Values.Any(Function(s) s.IsEnabled AndAlso s.IsRunning AndAlso Not s.ReaderOnLine)))
         Dim received As ObservationMessage = host.Observations(0)
         Assert.Equal(TagHex(4242), received.EPCData)
@@ -95,21 +85,21 @@ Public Class HostLinkTests
         For serial As Integer = 1 To 3
           link.LogTagObservation(Observation(serial))
         Next
-        Assert.True(WaitFor(Function() link.TagObservationCount = 3 AndAlso stored = 3))
+        Assert.True(Station.WaitFor(Function() link.TagObservationCount = 3 AndAlso stored = 3))
         Assert.Equal(0, sent)
 
         host.Open(port)
-        Assert.True(WaitFor(Function() host.Observations.Count = 3 AndAlso link.TagObservationCount = 0 AndAlso sent = 3))
+        Assert.True(Station.WaitFor(Function() host.Observations.Count = 3 AndAlso link.TagObservationCount = 0 AndAlso sent = 3))
 
         ' Closed while the station is logged on.
         host.Close()
         For serial As Integer = 4 To 5
           link.LogTagObservation(Observation(serial))
         Next
-        Assert.True(WaitFor(Function() link.TagObservationCount = 2 AndAlso stored = 5))
+        Assert.True(Station.WaitFor(Function() link.TagObservationCount = 2 AndAlso stored = 5))
 
         host.Open(port)
-        Assert.True(WaitFor(Function() host.Observations.Count = 5 AndAlso link.TagObservationCount = 0 AndAlso sent = 5))
+        Assert.True(Station.WaitFor(Function() host.Observations.Count = 5 AndAlso link.TagObservationCount = 0 AndAlso sent = 5))
         Assert.Equal(Enumerable.Range(1, 5).Select(Function(s) TagHex(s)), host.Observations.Select(Function(o) o.EPCData))
         Assert.Equal({True, False, True}, changes.ToArray())
       Finally
@@ -133,12 +123,12 @@ Public Class HostLinkTests
       link.Start()
       Try
         ' Closed once the station is idle: logged on and its status sent (see GalaxyTRACKHost.Close).
-        Assert.True(WaitFor(Function() link.IsConnected AndAlso host.StationStatuses.Count = 1))
+        Assert.True(Station.WaitFor(Function() link.IsConnected AndAlso host.StationStatuses.Count = 1))
         host.Close()
         host.Open(port)
 
         link.LogTagObservation(Observation(7))
-        Assert.True(WaitFor(Function() host.Observations.Count = 1 AndAlso link.TagObservationCount = 0))
+        Assert.True(Station.WaitFor(Function() host.Observations.Count = 1 AndAlso link.TagObservationCount = 0))
         Assert.Equal(1, stored)
         Assert.Equal(1, host.LoggedOnStations.Count)
       Finally
@@ -158,7 +148,7 @@ Public Class HostLinkTests
       link.Start()
       Try
         ' The worker's first CopyHostTable creates the cache with its tables.
-        Assert.True(WaitFor(Function() CacheHasTables(cache)))
+        Assert.True(Station.WaitFor(Function() CacheHasTables(cache)))
         FillCache(cache)
 
         Dim fromHost As Boolean = True
