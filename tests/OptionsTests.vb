@@ -11,7 +11,7 @@ Public Class OptionsTests
   Private ReadOnly mForm As Part_Display.frmMain
 
   Public Sub New()
-    mStation.SetField(New AIM96(AIM96.FilterValues.SingleItem, AIM96.ProcessCodes.Raw, 0, 123456, 1, 2, "2016-5-4", 9).GetHexStringFull())
+    mStation.SetReaderField(New AIM96(AIM96.FilterValues.SingleItem, AIM96.ProcessCodes.Raw, 0, 123456, 1, 2, "2016-5-4", 9).GetHexStringFull())
     mForm = mStation.OpenMainForm()
   End Sub
 

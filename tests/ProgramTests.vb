@@ -48,13 +48,13 @@ Public Class ProgramTests
 
   <Fact>
   Public Sub ReaderConnectionShowsInStatusStrip()
-    mStation.SetField(mAIM96Hex)
+    mStation.SetReaderField(mAIM96Hex)
     Using form As Part_Display.frmMain = mStation.OpenMainForm()
       Dim status As ToolStripStatusLabel = Station.Member(Of ToolStripStatusLabel)(form, "ssReaderStatus")
       Assert.True(Station.WaitFor(Function() status.Text = "Reader Connected"))
       Assert.Equal(Color.LimeGreen, status.BackColor)
 
-      mStation.SetField()
+      mStation.SetReaderField()
       Assert.True(Station.WaitFor(Function() status.Text = "No Reader"))
       Assert.Equal(Color.Red, status.BackColor)
     End Using
@@ -66,7 +66,7 @@ Public Class ProgramTests
       picture.Save(Path.Combine(mStation.Folder, "123456.jpg"), Imaging.ImageFormat.Jpeg)
     End Using
     Part_Display.App.Configuration.ImagePath = mStation.Folder
-    mStation.SetField(mAIM96Hex)
+    mStation.SetReaderField(mAIM96Hex)
     Using form As Part_Display.frmMain = mStation.OpenMainForm()
       Dim partNumber As Label = Station.Member(Of Label)(form, "lblPartNbr")
       Dim search As Label = Station.Member(Of Label)(form, "lblSearch")
@@ -78,10 +78,10 @@ Public Class ProgramTests
       Station.WaitFor(Function() False, 1)
       Assert.Same(shown, part.Image)
 
-      mStation.SetField(mAIM128Hex)
+      mStation.SetReaderField(mAIM128Hex)
       Assert.True(Station.WaitFor(Function() partNumber.Text = "AB-12345"))
 
-      mStation.SetField(mAIM96Hex, mAIM128Hex)
+      mStation.SetReaderField(mAIM96Hex, mAIM128Hex)
       Assert.True(Station.WaitFor(Function() search.Text = "(Too Many Parts)"))
       Assert.Equal(Color.DarkSalmon, search.BackColor)
       Assert.Equal("AB-12345", partNumber.Text)
@@ -90,7 +90,7 @@ Public Class ProgramTests
 
   <Fact>
   Public Sub MenuExitClosesAndShutsReaderDown()
-    mStation.SetField(mAIM96Hex)
+    mStation.SetReaderField(mAIM96Hex)
     Using form As Part_Display.frmMain = mStation.OpenMainForm()
       Dim reader As RenleTro.RFID.ThingMagic.M5eControl = Station.Member(Of RenleTro.RFID.ThingMagic.M5eControl)(form, "m_RG900")
       Assert.True(Station.WaitFor(Function() reader.IsConnected))

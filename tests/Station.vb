@@ -27,7 +27,7 @@ Public Class Station
   End Sub
 
   ''' <summary>The tags in the reader's field, as full EPC hex; none removes the field (no reader).</summary>
-  Public Sub SetField(ByVal ParamArray TagHex As String())
+  Public Sub SetReaderField(ByVal ParamArray TagHex As String())
     If TagHex.Length = 0 Then File.Delete(FieldFile) Else File.WriteAllLines(FieldFile, TagHex)
   End Sub
 
@@ -51,11 +51,6 @@ Public Class Station
 
   Public Shared Sub SetField(ByVal Target As Object, ByVal Name As String, ByVal Value As Object)
     Target.GetType().GetField(Name, Flags).SetValue(Target, Value)
-  End Sub
-
-  ''' <summary>Calls an event handler (sender, EventArgs) of the form.</summary>
-  Public Shared Sub Invoke(ByVal Target As Object, ByVal Handler As String)
-    Target.GetType().GetMethod(Handler, Flags).Invoke(Target, New Object() {Target, EventArgs.Empty})
   End Sub
 
   ''' <summary>Pumps the UI thread until Condition holds or Seconds pass.</summary>
