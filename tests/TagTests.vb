@@ -36,6 +36,8 @@ Public Class TagTests
     Assert.Equal("urn:mellelio:tag:aim-96:2.2.3.123456.7.12.2015-03-07.4242", uri)
     Assert.True(tag.Equals(AIM96.ParseTagEncodingURI(uri)))
     Assert.True(tag.Equals(AIM96.ParseTagEncodingURI(uri.Substring("urn:mellelio:tag:".Length))))
+    ' UniqueData writes MfrDate in the current culture's default form.
+    Assert.Equal($"2.3.123456  >  07.12.{#3/7/2015#}.04242", tag.GetDisplayString())
   End Sub
 
   <Fact>

@@ -592,7 +592,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
     Get
       Return _
         String.Format("{0:D1}.{1:D1}.{2:D2}", _
-          ProcCode, PaintCount, PartNumber)
+          CInt(ProcCode), PaintCount, PartNumber)
     End Get
   End Property
 
