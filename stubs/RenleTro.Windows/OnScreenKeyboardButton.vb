@@ -1,5 +1,5 @@
 ' Stand-in for the RenleTro on-screen keyboard button: a button that shows or hides a small
-' top-most keyboard (0-9, A-Z, Backspace) which types into FocusControl.
+' top-most keyboard (0-9, '.', A-Z, Backspace) which types into FocusControl.
 Namespace RenleTro
 
     Public Class OnScreenKeyboardButton
@@ -56,7 +56,7 @@ Namespace RenleTro
         Private Function BuildKeyboard() As Form
             Dim frm As New KeyboardForm()
             Dim keys As New List(Of String)
-            For Each c As Char In "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ"
+            For Each c As Char In "0123456789.ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                 keys.Add(c.ToString())
             Next
             keys.Add("Back")
