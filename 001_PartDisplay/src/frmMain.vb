@@ -510,7 +510,15 @@ Public Class frmMain
 
                 If (byteImageArray IsNot Nothing) Then ms = New MemoryStream(byteImageArray)
                 If (ms IsNot Nothing) Then pImage = Image.FromStream(ms)
-                If (pImage IsNot Nothing) Then picPart.Image = pImage
+                If (pImage IsNot Nothing) Then
+                    ' The picture shown before is released once the new one has replaced it.
+                    Dim previousImage As Image = picPart.Image
+                    picPart.Image = pImage
+                    If (previousImage IsNot Nothing) Then previousImage.Dispose()
+                    ' The picture reads its stream for as long as it is shown, so the stream
+                    ' stays open with it.
+                    ms = Nothing
+                End If
 
 
             End If
@@ -533,6 +541,8 @@ Public Class frmMain
 
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.ERROR, Resources2.ERRORMSG1_00___Exception_in___0______1_____2_, Me.Text, Resources2.MainForm_026_Update_Part_Display, ex.ToString)
+            ' A file that is no picture must not stay open and locked.
+            If (fs IsNot Nothing) Then fs.Dispose()
         End Try
 
     End Sub
