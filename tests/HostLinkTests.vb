@@ -185,6 +185,14 @@ Public Class HostLinkTests
         Assert.True(link.GetColorsFromMasterTable(colours, fromHost, stamp))
         Assert.Equal(2, colours.Count)
         Assert.True(link.GetPartDetailRecordByToPart("2002", part, fromHost, stamp))
+
+        ' A refresh puts back a table that the cache has lost.
+        Using connection As New SqlCeConnection("Data Source=" & cache)
+          connection.Open()
+          Call New SqlCeCommand("DROP TABLE Colors", connection).ExecuteNonQuery()
+        End Using
+        Call New DatabaseLookup(NoHostDatabase).CopyHostTable()
+        Assert.True(CacheHasTables(cache))
       Finally
         link.Shutdown()
       End Try

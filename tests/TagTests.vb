@@ -63,6 +63,10 @@ Public Class TagTests
     Assert.Equal(#3/1/2020#, decoded.MfrDate)
     Assert.Equal(77US, decoded.SerialNumber)
     Assert.Null(AIM96.TryConvertTagHexToAIM96(tag.GetHexStringFull()))
+
+    ' A part number may hold periods, but only characters 0x20 through 0x7F.
+    Assert.Equal("AB.12", AIM128.ParseTagEncodingURI("urn:mellelio:tag:aim-128:1.40.5.AB.12.3.4.2020-03-01.77").PartNumber)
+    Assert.Throws(Of EPCFieldInvalidException)(Function() New AIM128(AIM128.FilterValues.Grouping, 40, 5, "AB" & vbTab & "12", 3, 4, "2020-03-01", 77))
   End Sub
 
   <Fact>
@@ -107,6 +111,9 @@ Public Class TagTests
     Dim badDay As New AIM96Words(hex)
     badDay.SetBits(27, 14, (15 << 9) Or 366)
     Assert.Null(AIM96.TryConvertTagHexToAIM96(badDay.Hex))
+    ' Right length and toggle bit, but the AFI &H0C belongs to neither encoding.
+    Assert.False(AIM96.IsValidGen2PC(Functions.EncodeProtocolControl(6, True, &HC)))
+    Assert.False(AIM128.IsValidGen2PC(Functions.EncodeProtocolControl(8, True, &HC)))
 
     Dim parsed As AIM96 = Nothing
     Assert.False(AIM96.TryParseTagEncodingURI("aim-96:2.2.3.123456.0.12.2015-03-07.4242", parsed))

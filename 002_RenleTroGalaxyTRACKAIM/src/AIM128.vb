@@ -535,7 +535,7 @@ Partial Public Class AIM128
         If Data.Length <> (NumBits \ 16 + 1) Then Return Nothing
         ' Word 0 is the Gen2 protocol control word.
         Dim Gen2PC As UInt16 = Data(0)
-        Dim EPCData() As UInt16 = ArrayEx.GetSubset(Of UInt16)(Data, 1, 6)
+        Dim EPCData() As UInt16 = ArrayEx.GetSubset(Of UInt16)(Data, 1, NumBits \ 16)
         Return TryConvertTagDataToAIM128(Gen2PC, EPCData)
     End Function
 
@@ -675,19 +675,22 @@ Partial Public Class AIM128
         ' the whole string.
         If Regex.Match(Uri, UriRegexPatternTag).Success Then
 
-            ' Split Uri into fields
-            Dim Fields() As String = Uri.Split(":")(4).Split(".")
+            ' Split Uri into fields. The part number may hold periods and colons itself, so the
+            ' body is taken after the prefix, and the fields after the part number are counted
+            ' from the end.
+            Dim Fields() As String = Uri.Substring(UriRegexPatternPrefix.Length).Split(".")
+            Dim PartNumberPeriods As Integer = Fields.Length - 8
             ' The pattern has already confirmed the numeric fields are digits in range, so these
             ' conversions only see valid text.
             Dim FilterValue As FilterValues = CByte(Fields(0))
             Dim ProcessCode As Byte = Fields(1)
             Dim PaintCount As Byte = Fields(2)
-            Dim PartNumber As String = Fields(3)
-            Dim PlantCode As Byte = Fields(4)
-            Dim StationId As Byte = Fields(5)
+            Dim PartNumber As String = String.Join(".", Fields, 3, PartNumberPeriods + 1)
+            Dim PlantCode As Byte = Fields(PartNumberPeriods + 4)
+            Dim StationId As Byte = Fields(PartNumberPeriods + 5)
             ' The date stays text here and is passed to the constructor unconverted.
-            Dim MfrDate As String = Fields(6)
-            Dim SerialNumber As UInt16 = Fields(7)
+            Dim MfrDate As String = Fields(PartNumberPeriods + 6)
+            Dim SerialNumber As UInt16 = Fields(PartNumberPeriods + 7)
 
             Try
                 Return New AIM128(FilterValue, ProcessCode, PaintCount, PartNumber, PlantCode, StationId, MfrDate, SerialNumber)
@@ -787,6 +790,8 @@ Partial Public Class AIM128
             Return False
         End If
         Dim AFI As Byte = Functions.GetAFIFromPC(Gen2PC)
+        ' Only AFI 0x08 through 0x0A belong to AIM-128, as in the Gen2PC constructor.
+        If AFI < &H8 Or &HA < AFI Then Return False
         Try
             AFIToFilterValue(AFI)
         Catch ex As Exception
@@ -868,7 +873,7 @@ Partial Public Class AIM128
             ' the encoder.
             Throw New EPCFieldOutOfRangeException(_FS(156), _FS(288), PartNumber, 1, MaxPartNumberLength)
 
-        ElseIf Not Regex.IsMatch(PartNumber, _RE_PartNumber) Then
+        ElseIf Not Regex.IsMatch(PartNumber, "^" & _RE_PartNumber & "$") Then
             Throw New EPCFieldInvalidException(_FS(156), _FS(288), PartNumber)
 
         Else
@@ -969,8 +974,8 @@ Partial Public Class AIM128
         ' The low 9 bits hold the day of year. 10301 And &H1FF gives 61.
         Dim MfrIntJulianDay As Integer = (EncodedMfrDate And &H1FF)
         Dim MfrDateBase As Date
-        ' Rejects a day past the end of its year. Only leap years allow 366.
-        If (MfrIntJulianDay > CInt(IIf(Date.IsLeapYear(MfrIntYear), 366, 365))) Then Throw New EPCFieldInvalidException(_FS(156), _FS(2306), EncodedMfrDate, _FS(2360))
+        ' Rejects day 0 and a day past the end of its year. Only leap years allow 366.
+        If (MfrIntJulianDay < 1 OrElse MfrIntJulianDay > CInt(IIf(Date.IsLeapYear(MfrIntYear), 366, 365))) Then Throw New EPCFieldInvalidException(_FS(156), _FS(2306), EncodedMfrDate, _FS(2360))
         MfrDateBase = New Date(MfrIntYear, 1, 1)
         ' Day 1 is 1 January, hence the minus one. In 2020, day 61 is 1 March.
         Dim retval As DateTime = MfrDateBase.AddDays(MfrIntJulianDay - 1)

@@ -360,16 +360,15 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
     Dim YearOffset As UInteger = EncodedMfrDate >> 9
     Dim IntYear As Integer = 2000 + YearOffset
     Dim IntDayOfYear As Integer = (EncodedMfrDate And &H1FF)
-    ' Rejects days past the end of the year, such as day 366 in a non-leap year.
-    If IntDayOfYear > If(DateTime.IsLeapYear(IntYear), 366, 365) Then _
+    ' Rejects day 0 and days past the end of the year, such as day 366 in a non-leap year.
+    If IntDayOfYear < 1 OrElse IntDayOfYear > If(DateTime.IsLeapYear(IntYear), 366, 365) Then _
       Throw New EPCFieldInvalidException(AIM96.EncodingScheme, MfrDateFieldName, _
-          EncodedMfrDate, "Day of year greater than number of days in that year")
+          EncodedMfrDate, "Day of year is 0 or greater than number of days in that year")
 
     Dim IntYearFirstDay As New DateTime(IntYear, 1, 1)
-    ' Day 1 maps to 1 January, and day 0 to 31 December of the previous year.
+    ' Day 1 maps to 1 January.
     Dim mfrDate As DateTime = IntYearFirstDay.AddDays(IntDayOfYear - 1)
-    ' Any date outside 2014..2031 is rejected, for example offset 14 with day 0, which is 31 Dec
-    ' 2013.
+    ' Any date outside 2014..2031 is rejected, for example offset 13, which is 2013.
     If mfrDate.CompareTo(MinMfrDate) < 0 OrElse mfrDate.CompareTo(MaxMfrDate) > 0 Then
       Throw New EPCFieldOutOfRangeException(EncodingScheme, _
           MfrDateFieldName, EncodedMfrDate, MinMfrDate, MaxMfrDate)
@@ -929,6 +928,8 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
     If Not (Functions.GetNumWordsFromPC(Gen2PC) = Functions.WordsForNumBits(96)) Then Return False
     If Not (Functions.GetNSIToggleBitFromPC(Gen2PC) = True) Then Return False
     Dim AFI As Byte = Functions.GetAFIFromPC(Gen2PC)
+    ' Only AFI &H8 to &HA are assigned to AIM-96, as in the Gen2PC constructor.
+    If AFI < &H8 Or AFI > &HA Then Return False
     Try
       AIM96.AFIToFilterValue(AFI)
     Catch ex As Exception

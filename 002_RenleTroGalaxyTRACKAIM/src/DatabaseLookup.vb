@@ -76,12 +76,14 @@ Public Class DatabaseLookup
 			End If
 
 			For Each TableName As String In AllTables.Keys
-				If RenleTro.Data.Misc.CopyTable(hostConnection, localConnection, TableName) Then
+				bReturn = RenleTro.Data.Misc.CopyTable(hostConnection, localConnection, TableName)
+				If bReturn Then
 					' This is the age reported by every local fallback lookup, and it is
 					' updated when any single table copy succeeds.
 					mLocalCopyTimestamp = DateTime.Now ' update local timestamp when data is refreshed
-					retValue = retValue And bReturn
 				End If
+				' Success means every table was copied.
+				retValue = retValue And bReturn
 			Next
 
 			Return retValue
@@ -106,10 +108,10 @@ Public Class DatabaseLookup
 			End If
 
 			' A missing version file maps to this value, so a cache without one is backed up,
-			' deleted and rebuilt. The backup name is built from the version, so
-			' "DBVersionHostCache" becomes HostCacheDBVersionHostCache.sdf next to the version
-			' file.
-			If version = CreateDBVersionHostCache Then
+			' deleted and rebuilt, as is a cache of an older version. The backup name is built
+			' from the version, so "DBVersionHostCache" becomes HostCacheDBVersionHostCache.sdf
+			' next to the version file.
+			If version = CreateDBVersionHostCache OrElse (Not String.IsNullOrEmpty(version) AndAlso version < LocalDBVersion) Then
 				'save current copy of the local copy so we can keep old versions
 				AppLogger.LogMsgUncond(LogLevel.Information, "PreserveCurrentLocalDBCopy", HostCacheDB, version, LocalDBVersion)
 				Dim DBCopy As String = IO.Path.Combine(IO.Path.GetDirectoryName(LocalCopyDbVersionFile), String.Format("HostCache{0}.sdf", version))
@@ -129,7 +131,7 @@ Public Class DatabaseLookup
 				SetLocalCopyVersionFile(LocalCopyDbVersionFile)
 				AppLogger.LogMsgUncond(LogLevel.Information, "UpdateHostCacheVersion", HostCacheDB, version, LocalDBVersion)
 			ElseIf version <> LocalDBVersion Then
-				' A different version only logs a warning; the cache is not rebuilt in this
+				' A newer version only logs a warning; the cache is not rebuilt in this
 				' branch.
 				AppLogger.LogMsg(LogLevel.Warning, "HostCacheAlreadyOnLatestVersion", version)
 			End If
@@ -454,13 +456,15 @@ Public Class DatabaseLookup
 			TableNames = New List(Of String)
 
 			Dim cmd As IDbCommand = Connection.CreateCommand()
-			cmd.CommandText = "SELECT name, NULL AS database_id FROM sys.sysobjects WHERE type = 'U' ORDER BY name"
+			' INFORMATION_SCHEMA.TABLES is the catalog view that SQL Server Compact shares with
+			' SQL Server.
+			cmd.CommandText = "SELECT TABLE_NAME AS name FROM INFORMATION_SCHEMA.TABLES ORDER BY TABLE_NAME"
 
-			Dim rdr As IDataReader = cmd.ExecuteReader()
-
-			Do While rdr.Read
-				TableNames.Add(GetStringValue(rdr.Item("name"), "", True))
-			Loop
+			Using rdr As IDataReader = cmd.ExecuteReader()
+				Do While rdr.Read
+					TableNames.Add(GetStringValue(rdr.Item("name"), "", True))
+				Loop
+			End Using
 			Return True
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "SqlDbMaintTask_Execute_Failure", ex)
@@ -491,11 +495,11 @@ Public Class DatabaseLookup
 			tableNameParam.Value = If(CObj(TableName), DBNull.Value)
 			cmd.Parameters.Add(tableNameParam)
 
-			Dim rdr As IDataReader = cmd.ExecuteReader()
-
-			Do While rdr.Read
-				ColumNames.Add(GetStringValue(rdr.Item("name"), "", True))
-			Loop
+			Using rdr As IDataReader = cmd.ExecuteReader()
+				Do While rdr.Read
+					ColumNames.Add(GetStringValue(rdr.Item("name"), "", True))
+				Loop
+			End Using
 			Return True
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "SqlDbMaintTask_Execute_Failure", ex)
@@ -540,6 +544,7 @@ Public Class DatabaseLookup
 				End If
 			Next
 		End If
+		Connection.Close()
 		Return retValue
 	End Function
 	''' <summary>

@@ -21,9 +21,9 @@ Imports System.Runtime.Serialization
         ' Nothing.
         Me.Image = Nothing
         If (img IsNot Nothing) AndAlso (img.Length <> 0) Then
-            Using mStream As New System.IO.MemoryStream(img)
-                Me.Image = System.Drawing.Image.FromStream(mStream)
-            End Using
+            ' The image reads its stream for as long as it lives, so the stream stays open.
+            Dim mStream As New System.IO.MemoryStream(img)
+            Me.Image = System.Drawing.Image.FromStream(mStream)
         End If
     End Sub
 

@@ -234,12 +234,15 @@ Namespace System.Data.SqlServerCe
 			Return CreateParameter()
 		End Function
 
+		''' <summary>SQL CE's catalog view of the tables, read from SQLite's own catalog.</summary>
+		Private Const InformationSchemaTables As String = "(SELECT name AS TABLE_NAME, 'TABLE' AS TABLE_TYPE FROM sqlite_master WHERE type = 'table')"
+
 		''' <summary>Builds the SQLite command that runs this one, with copies of the parameters.</summary>
 		Private Function ToSqlite() As SqliteCommand
 			If Connection Is Nothing Then Throw New InvalidOperationException("The command has no connection.")
 			If CommandType <> CommandType.Text Then Throw New NotSupportedException("Only text commands are supported.")
 			Dim cmd As SqliteCommand = Connection.Inner.CreateCommand()
-			cmd.CommandText = CommandText
+			cmd.CommandText = Text.RegularExpressions.Regex.Replace(CommandText, "\bINFORMATION_SCHEMA\.TABLES\b", InformationSchemaTables, Text.RegularExpressions.RegexOptions.IgnoreCase)
 			If CommandTimeout > 0 Then cmd.CommandTimeout = CommandTimeout
 			If Transaction IsNot Nothing Then cmd.Transaction = Transaction.Inner
 			For Each p As SqlCeParameter In mParameters
