@@ -197,7 +197,7 @@ Public Class frmOptions
 
 
                 If Button Is Nothing Then
-                    Button = FindMenuButton(tlpMenu, PanelNamep(ctrl))
+                    Button = FindMenuButton(tlpMenu, MenuButtonName(ctrl))
                 End If
 
                 If Button IsNot Nothing Then
@@ -228,7 +228,7 @@ Public Class frmOptions
         Return Nothing
     End Function
 
-    Private Function PanelNamep(ctrl As TabPage) As String
+    Private Function MenuButtonName(ctrl As TabPage) As String
         Return "btn" & ctrl.Name.Substring(3) ' if tab name is "tabGeneral", produces "btnGeneral".
     End Function
 

@@ -48,8 +48,8 @@ Partial Public Class AIM128
     ''' MaxPartNumberChar and MaxPartNumberLength.
     ''' </summary>
     Private Const _RE_PartNumber As String = "[\x20-\x7F]{1,9}"
-    Private Const _RE_MfrDateDay As String = "([1-9]|[1-2][0-9]|3[0-1])"
-    Private Const _RE_MfrJulianDay As String = "([1-9]|[1-2][0-9]|3[0-1])"
+    Private Const _RE_PlantCode As String = "([1-9]|[1-2][0-9]|3[0-1])"
+    Private Const _RE_StationId As String = "([1-9]|[1-2][0-9]|3[0-1])"
     ''' <summary>
     ''' Years 2014 through 2031, the span of MinMfrDate and MaxMfrDate; month and day may carry a
     ''' leading zero.
@@ -67,8 +67,8 @@ Partial Public Class AIM128
         _RE_ProcessCode & "\." & _
         _RE_PaintCount & "\." & _
         _RE_PartNumber & "\." & _
-        _RE_MfrDateDay & "\." & _
-        _RE_MfrJulianDay & "\." & _
+        _RE_PlantCode & "\." & _
+        _RE_StationId & "\." & _
         _RE_MfrDateCombined & "\." & _
         _RE_SerialNumber
     ''' <summary>

@@ -60,7 +60,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   ''' Paint count 0 to 31 fills the 5-bit field at bits 84..80. A leading zero such as "05" does not
   ''' match.
   ''' </summary>
-  Private Const _PainCount As String = "([0-9]|[1-2][0-9]|3[0-1])"
+  Private Const _PaintCount As String = "([0-9]|[1-2][0-9]|3[0-1])"
   ''' <summary>
   ''' Four to nine digits, so part numbers under 1000 must be zero-padded. The largest, 999999999,
   ''' fits the 32-bit field at bits 79..48.
@@ -76,7 +76,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   ''' month and day may carry a leading zero. The day is not checked against the length of the month
   ''' here.
   ''' </summary>
-  Private Const _YearWeek As String = _
+  Private Const _MfrDate As String = _
     "(201[4-9]|202[0-9]|203[0-1])-(0?[1-9]|1[0-2])-(0?[1-9]|[1-2][0-9]|3[0-1])"
   ''' <summary>
   ''' Serial 1 to 16383 (2^14 - 1) fills the 14-bit field at bits 13..0, written without leading
@@ -103,11 +103,11 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   Public Const UriRegexPatternTagBody As String = _
     _FilterValue & "\." & _
     _ProcCode & "\." & _
-    _PainCount & "\." & _
+    _PaintCount & "\." & _
     _PartNumber & "\." & _
     _PlantCode & "\." & _
     _StationId & "\." & _
-    _YearWeek & "\." & _
+    _MfrDate & "\." & _
     _SerialNumber
 
   ''' <summary>
@@ -408,7 +408,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   Private Const FilterValueFieldName As String = "Filter Value"
   Private Const Reserved1FieldName As String = "Reserved 1"
   Private Const ProcCodeFieldName As String = "Process Code"
-  Private Const PainCountFieldName As String = "Paint Count"
+  Private Const PaintCountFieldName As String = "Paint Count"
   Private Const PartNumberFieldName As String = "Part Number"
   Private Const Reserved2FieldName As String = "Reserved 2"
   Private Const PlantCodeFieldName As String = "Plant Code"
@@ -470,10 +470,10 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   Public Property PaintCount As Byte
     Get
       ' The setter is Protected, so outside code cannot change the paint count of an existing tag.
-      Return CByte(GetEPCField(PainCountFieldName, 84, 80, MinPaintCount, MaxPaintCount))
+      Return CByte(GetEPCField(PaintCountFieldName, 84, 80, MinPaintCount, MaxPaintCount))
     End Get
     Protected Set(value As Byte)
-      SetEPCField(PainCountFieldName, 84, 80, MinPaintCount, MaxPaintCount, value)
+      SetEPCField(PaintCountFieldName, 84, 80, MinPaintCount, MaxPaintCount, value)
     End Set
   End Property
 
@@ -682,7 +682,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
     If Result Then _
       Result = IsEPCFieldInRange(ProcCodeFieldName, 87, 85, MinProcCode, MaxProcCode)
     If Result Then _
-      Result = IsEPCFieldInRange(PainCountFieldName, 84, 80, MinPaintCount, MaxPaintCount)
+      Result = IsEPCFieldInRange(PaintCountFieldName, 84, 80, MinPaintCount, MaxPaintCount)
     If Result Then _
       Result = IsEPCFieldInRange(PartNumberFieldName, 79, 48, MinPartNumberValue, MaxPartNumberValue)
     If Result Then _

@@ -233,15 +233,13 @@ Public Class AIMPlacard : Inherits MelleLio.MelleLioTag
         'Check to ensure we've gotten a valid URI to parse
         If System.Text.RegularExpressions.Regex.Match(Uri, UriRegexPatternTag).Success Then
             ' In "urn:mellelio:tag:aim-placard:4.0.N" the part at index 4 is "4.0.N".
-            Dim hdr() As String = Uri.Split(":"c)(4).Split("."c)
-            Dim h1 As Byte = CByte(hdr(0))
-            Dim sh1 As Byte = CByte(hdr(1))
+            Dim fields() As String = Uri.Split(":"c)(4).Split("."c)
             ' The pattern caps this at 65535, so CUShort cannot overflow. Header and subheader are
             ' pinned to 4 and 0 by the pattern, so only this value reaches the constructor.
-            Dim sh2 As UShort = CUShort(hdr(2))
+            Dim colorCode As UShort = CUShort(fields(2))
 
             Try
-                Return New AIMPlacard(sh2)
+                Return New AIMPlacard(colorCode)
             Catch ex As Exception
                 Throw ex
             End Try

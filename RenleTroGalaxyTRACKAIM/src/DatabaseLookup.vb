@@ -251,17 +251,17 @@ Public Class DatabaseLookup
 	Private Function DoesPartHaveDetail(ByVal Connection As IDbConnection, ByVal FromPart As String, ByRef PartDetails As List(Of PartDetailRecord)) As Boolean
 		PartDetails = New List(Of PartDetailRecord)
 
-		Dim createSQL As String = "SELECT * FROM PartDetail where FromPart = @FromPart"
-		Dim KeepConnectionOpen = False
+		Dim selectSQL As String = "SELECT * FROM PartDetail where FromPart = @FromPart"
+		Dim CloseConnection = False
 		Try
 			' open DB Connection
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				KeepConnectionOpen = True
+				CloseConnection = True
 			End If
 
 			Dim TestCommand As IDbCommand = Connection.CreateCommand
-			TestCommand.CommandText = createSQL
+			TestCommand.CommandText = selectSQL
 
 			' SqlCe and SqlClient need their own parameter types, so the factory must match
 			' the connection provider.
@@ -299,7 +299,7 @@ Public Class DatabaseLookup
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "errGetPartList", ex)
 		Finally
-			If KeepConnectionOpen Then
+			If CloseConnection Then
 				Connection.Close()
 			End If
 		End Try
@@ -311,17 +311,17 @@ Public Class DatabaseLookup
 
 		' ToPart is the primary key of the local PartDetail table, so at most one row is
 		' expected and only the first is read.
-		Dim createSQL As String = "SELECT * FROM PartDetail where ToPart = @ToPart"
-		Dim KeepConnectionOpen = False
+		Dim selectSQL As String = "SELECT * FROM PartDetail where ToPart = @ToPart"
+		Dim CloseConnection = False
 		Try
 			' open DB Connection
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				KeepConnectionOpen = True
+				CloseConnection = True
 			End If
 
 			Dim TestCommand As IDbCommand = Connection.CreateCommand
-			TestCommand.CommandText = createSQL
+			TestCommand.CommandText = selectSQL
 
 			If TypeOf Connection Is SqlServerCe.SqlCeConnection Then
 				TestCommand.Parameters.Add(SqlCeConnectionManager.AsSqlParameter("@ToPart", ToPart, 9, False))
@@ -353,7 +353,7 @@ Public Class DatabaseLookup
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "errGetPartList", ex)
 		Finally
-			If KeepConnectionOpen Then
+			If CloseConnection Then
 				Connection.Close()
 			End If
 		End Try
@@ -363,17 +363,17 @@ Public Class DatabaseLookup
 	Private Function GetColorsList(ByVal Connection As IDbConnection, ByRef ColorsList As List(Of ColorsRecord)) As Boolean
 		ColorsList = New List(Of ColorsRecord)
 
-		Dim createSQL As String = "SELECT * FROM Colors"
-		Dim KeepConnectionOpen = False
+		Dim selectSQL As String = "SELECT * FROM Colors"
+		Dim CloseConnection = False
 		Try
 			' open DB Connection
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				KeepConnectionOpen = True
+				CloseConnection = True
 			End If
 
 			Dim TestCommand As IDbCommand = Connection.CreateCommand
-			TestCommand.CommandText = createSQL
+			TestCommand.CommandText = selectSQL
 
 			Using TestResults As IDataReader = TestCommand.ExecuteReader
 				Do While TestResults.Read
@@ -395,7 +395,7 @@ Public Class DatabaseLookup
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "errGetColorsList", ex)
 		Finally
-			If KeepConnectionOpen Then
+			If CloseConnection Then
 				Connection.Close()
 			End If
 		End Try
@@ -404,12 +404,12 @@ Public Class DatabaseLookup
 	Private Function GetProcessCodeList(ByVal Connection As IDbConnection, ByRef ProcessCodeList As List(Of ProcessCodesRecord)) As Boolean
 		ProcessCodeList = New List(Of ProcessCodesRecord)
 
-		Dim KeepConnectionOpen = False
+		Dim CloseConnection = False
 		Try
 			' open DB Connection
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				KeepConnectionOpen = True
+				CloseConnection = True
 			End If
 
 			Dim TestCommand As IDbCommand = Connection.CreateCommand
@@ -435,7 +435,7 @@ Public Class DatabaseLookup
 		Catch ex As Exception
 			AppLogger.LogMsg(LogLevel.Error, "errGetProcessCodes", ex)
 		Finally
-			If KeepConnectionOpen Then
+			If CloseConnection Then
 				Connection.Close()
 			End If
 		End Try
@@ -444,11 +444,11 @@ Public Class DatabaseLookup
 
 	Public Function GetTableNames(Connection As IDbConnection, ByRef TableNames As List(Of String)) As Boolean
 		TableNames = Nothing
-		Dim bKeepConnectionOpen = False
+		Dim bCloseConnection = False
 		Try
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				bKeepConnectionOpen = True
+				bCloseConnection = True
 			End If
 
 			' If Open throws, TableNames is still Nothing, so callers must check the return
@@ -470,21 +470,21 @@ Public Class DatabaseLookup
 			AppLogger.LogMsg(LogLevel.Error, "SqlDbMaintTask_Execute_Failure", ex)
 			Return False
 		Finally
-			If bKeepConnectionOpen Then
+			If bCloseConnection Then
 				Connection.Close()
 			End If
 		End Try
 	End Function
-	Public Function GetColumnNames(Connection As IDbConnection, TableName As String, ByRef ColumNames As List(Of String)) As Boolean
-		ColumNames = Nothing
-		Dim bKeepConnectionOpen = False
+	Public Function GetColumnNames(Connection As IDbConnection, TableName As String, ByRef ColumnNames As List(Of String)) As Boolean
+		ColumnNames = Nothing
+		Dim bCloseConnection = False
 		Try
 			If Connection.State = ConnectionState.Closed Then
 				Connection.Open()
-				bKeepConnectionOpen = True
+				bCloseConnection = True
 			End If
 
-			ColumNames = New List(Of String)
+			ColumnNames = New List(Of String)
 
 			Dim cmd As IDbCommand = Connection.CreateCommand()
 			cmd.CommandText = "SELECT c.name FROM sys.columns AS c INNER JOIN sys.objects AS o ON c.object_id = o.object_id WHERE o.name = @TableName ORDER BY c.column_id"
@@ -497,7 +497,7 @@ Public Class DatabaseLookup
 
 			Using rdr As IDataReader = cmd.ExecuteReader()
 				Do While rdr.Read
-					ColumNames.Add(GetStringValue(rdr.Item("name"), "", True))
+					ColumnNames.Add(GetStringValue(rdr.Item("name"), "", True))
 				Loop
 			End Using
 			Return True
@@ -505,7 +505,7 @@ Public Class DatabaseLookup
 			AppLogger.LogMsg(LogLevel.Error, "SqlDbMaintTask_Execute_Failure", ex)
 			Return False
 		Finally
-			If bKeepConnectionOpen Then
+			If bCloseConnection Then
 				Connection.Close()
 			End If
 		End Try
@@ -559,7 +559,7 @@ Public Class DatabaseLookup
 			Dim Connection As New SqlServerCe.SqlCeConnection(connectionString)
 			Connection.Open()
 			'Start by generating Tables for the Database
-			retValueInitializeDatabase(Connection)
+			InitializeDatabase(Connection)
 			Connection.Close()
 			' Marks the tables as validated so CopyHostTable skips VerifyLocalCopyTableExists
 			' for this instance.
@@ -570,7 +570,7 @@ Public Class DatabaseLookup
 		End Try
 		Return False
 	End Function
-	Private Function retValueInitializeDatabase(Connection As SqlServerCe.SqlCeConnection) As Boolean
+	Private Function InitializeDatabase(Connection As SqlServerCe.SqlCeConnection) As Boolean
 		Try
 			For Each commandText As String In AllTables.Values
 				'start by creating Tables

@@ -155,7 +155,7 @@ Partial Public Class HostControl
 
         ' The order of the handles must match the WaitAny cases below: 0 is status, 1 is queue, 2
         ' is shutdown.
-        Dim HStrItem As WaitHandle() = New WaitHandle() {m_evtStationStatus, _
+        Dim WaitHandles As WaitHandle() = New WaitHandle() {m_evtStationStatus, _
                                                          m_qTagObservations.WaitDequeue, _
                                                          ShutdownEvent}
         Dim WaitResult As Integer = 0
@@ -289,7 +289,7 @@ Partial Public Class HostControl
 
                     ' WaitAny returns the lowest signalled index, or WaitTimeout (&H102) when
                     ' nothing is signalled.
-                    WaitResult = WaitHandle.WaitAny(HStrItem, HostCheckTimeOut, False)
+                    WaitResult = WaitHandle.WaitAny(WaitHandles, HostCheckTimeOut, False)
                     Select Case WaitResult
                         Case 0 ' the ManualResetEvent m_evtStationStatus was signaled
                         Case 1 ' the BlockingQueue(Of TagObservation) has content

@@ -193,17 +193,17 @@ Public Class TagObservation
    Function Clone() As TagObservation
       ' Assigns the backing fields directly, so nothing is reparsed. The copy refers to the
       ' same mTagId object, and RecordId is not copied.
-      Dim Ostec As New TagObservation
-      Ostec.Timestamp = Me.Timestamp
-      Ostec.mEPCData = Me.mEPCData
-      Ostec.mTagId = Me.mTagId
-      Ostec.StationName = Me.StationName
-      Ostec.ReaderId = Me.ReaderId
-      Ostec.Antenna = Me.Antenna
-      Ostec.ObsType = Me.ObsType
-      Ostec.ErrorCode = Me.ErrorCode
-      Ostec.Code1 = Me.Code1
-      Return Ostec
+      Dim Copy As New TagObservation
+      Copy.Timestamp = Me.Timestamp
+      Copy.mEPCData = Me.mEPCData
+      Copy.mTagId = Me.mTagId
+      Copy.StationName = Me.StationName
+      Copy.ReaderId = Me.ReaderId
+      Copy.Antenna = Me.Antenna
+      Copy.ObsType = Me.ObsType
+      Copy.ErrorCode = Me.ErrorCode
+      Copy.Code1 = Me.Code1
+      Return Copy
    End Function
 
 

@@ -125,12 +125,12 @@ Namespace MelleLio
          InitMelleLioTag(NumBits, Gen2PC, EPCData)
 
          ' Validate Header and SubHeader, throwing exception if not as expected
-         Dim S As Byte = CByte(EPCData(0) >> 8)
-         If S <> ExpectedHeaderByte Then _
-            Throw New ArgumentException(String.Format("Expected header byte {0} for this tag, but instead found {1}.", S, ExpectedHeaderByte), "Bytes")
-         Dim SubS As Byte = CByte(EPCData(0) And &HFF)
-         If SubS <> ExpectedSubHeaderByte Then _
-            Throw New ArgumentException(String.Format("Expected sub header byte {0} for this tag, but instead found {1}.", SubS, ExpectedSubHeaderByte), "Bytes")
+         Dim FoundHeader As Byte = CByte(EPCData(0) >> 8)
+         If FoundHeader <> ExpectedHeaderByte Then _
+            Throw New ArgumentException(String.Format("Expected header byte {0} for this tag, but instead found {1}.", FoundHeader, ExpectedHeaderByte), "Bytes")
+         Dim FoundSubHeader As Byte = CByte(EPCData(0) And &HFF)
+         If FoundSubHeader <> ExpectedSubHeaderByte Then _
+            Throw New ArgumentException(String.Format("Expected sub header byte {0} for this tag, but instead found {1}.", FoundSubHeader, ExpectedSubHeaderByte), "Bytes")
       End Sub
 
 
