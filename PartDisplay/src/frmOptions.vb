@@ -52,7 +52,7 @@ Public Class frmOptions
 
         If FTDIUSBPort.GetDeviceList(DeviceList, FTDIStatus) Then
             For Each dev As FTDI.DeviceInfo In DeviceList
-                If dev.ID = 67348009 Then 'ThingMagic G05M5P.01 RFID Reader (RG900G05M5P.01 serial number tag)
+                If dev.ID = frmMain.GEMINI_UHF_PID Then 'ThingMagic G05M5P.01 RFID Reader (RG900G05M5P.01 serial number tag)
                     cboRG900SerialNumber.SelectedIndex = cboRG900SerialNumber.Items.Add(dev.SerialNumber)
                 End If
             Next

@@ -868,7 +868,7 @@ Partial Public Class AIM128
 
             ' A null or empty part number fails first, before the length and character checks.
             Throw New EPCFieldInvalidException(_FS(156), _FS(288), PartNumber, _FS(2104))
-        ElseIf PartNumber.Length > 9 Then
+        ElseIf PartNumber.Length > MaxPartNumberLength Then
             ' Checking length before the pattern keeps inputs over nine characters from reaching
             ' the encoder.
             Throw New EPCFieldOutOfRangeException(_FS(156), _FS(288), PartNumber, 1, MaxPartNumberLength)
@@ -880,7 +880,7 @@ Partial Public Class AIM128
             Dim retval As Byte() = Text.Encoding.UTF8.GetBytes(PartNumber)
             ' Prepends zero bytes up to nine. "AB12" is 4 bytes, so New Byte(4) supplies 5 zeros,
             ' because the VB bound is the upper index. DecodePartNumber drops these zeros again.
-            If (retval.Length < 9) Then retval = ArrayEx.Concat(Of Byte)(CType(New Byte(8 - retval.Length) {}, Byte()), retval)
+            If (retval.Length < MaxPartNumberLength) Then retval = ArrayEx.Concat(Of Byte)(New Byte(8 - retval.Length) {}, retval)
             Return retval
         End If
     End Function
@@ -895,7 +895,7 @@ Partial Public Class AIM128
         ' Null raw data cannot be decoded.
         If EncodedPartNumber Is Nothing Then
             Throw New EPCFieldInvalidException(_FS(156), _FS(288), EncodedPartNumber, _FS(2104))
-        ElseIf EncodedPartNumber.Length > 9 Then
+        ElseIf EncodedPartNumber.Length > MaxPartNumberLength Then
             Throw New EPCFieldOutOfRangeException(_FS(156), _FS(288), EncodedPartNumber, 1, MaxPartNumberLength)
         End If
 
@@ -969,7 +969,7 @@ Partial Public Class AIM128
     Protected Shared Function DecodeMfrDate(ByVal EncodedMfrDate As UInt16) As DateTime
         ' The bits above the low 9 hold the year offset from 2000. 10301 >> 9 gives 20, which is
         ' 2020.
-        Dim MfrIntYearStrict As Integer = CUShort(EncodedMfrDate >> 9)
+        Dim MfrIntYearStrict As Integer = EncodedMfrDate >> 9
         Dim MfrIntYear As Integer = 2000 + MfrIntYearStrict
         ' The low 9 bits hold the day of year. 10301 And &H1FF gives 61.
         Dim MfrIntJulianDay As Integer = (EncodedMfrDate And &H1FF)

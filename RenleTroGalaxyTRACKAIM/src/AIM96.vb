@@ -925,7 +925,7 @@ Partial Public Class AIM96 : Inherits MelleLio.MelleLioTag : Implements _
   ''' </remarks>
   Public Shared Function IsValidGen2PC(ByVal Gen2PC As UInt16) As Boolean
     ' The word count and NSI bit must match what FilterValueToGen2PC produces.
-    If Not (Functions.GetNumWordsFromPC(Gen2PC) = Functions.WordsForNumBits(96)) Then Return False
+    If Not (Functions.GetNumWordsFromPC(Gen2PC) = Functions.WordsForNumBits(NumBits)) Then Return False
     If Not (Functions.GetNSIToggleBitFromPC(Gen2PC) = True) Then Return False
     Dim AFI As Byte = Functions.GetAFIFromPC(Gen2PC)
     ' Only AFI &H8 to &HA are assigned to AIM-96, as in the Gen2PC constructor.

@@ -71,33 +71,31 @@ Public Class AIMPlacard : Inherits MelleLio.MelleLioTag
     ' User bits, 8 bit value
     Public Overloads Property HeaderCode() As Byte
         Get
-            ' Bits 95 to 88; both limits are 4, equal to MinHeaderValue and MaxHeaderValue.
-            Return Me.GetEPCField("HeaderCode", 95, 88, 4, 4)
+            Return Me.GetEPCField("HeaderCode", 95, 88, MinHeaderValue, MaxHeaderValue)
         End Get
         Set(ByVal value As Byte)
-            Me.SetEPCField("HeaderCode", 95, 88, 4, 4, value)
+            Me.SetEPCField("HeaderCode", 95, 88, MinHeaderValue, MaxHeaderValue, value)
         End Set
     End Property
 
     ' User bits, 8 bit value
     Public Overloads Property SubHeaderCode() As Byte
         Get
-            ' Bits 87 to 80, limits fixed at 0. The four fields take 8 + 8 + 16 + 64 = 96 bits.
-            Return Me.GetEPCField("SubHeaderCode", 87, 80, 0, 0)
+            ' The four fields take 8 + 8 + 16 + 64 = 96 bits.
+            Return Me.GetEPCField("SubHeaderCode", 87, 80, MinSubHeaderValue, MaxSubHeaderValue)
         End Get
         Set(ByVal value As Byte)
-            Me.SetEPCField("SubHeaderCode", 87, 80, 0, 0, value)
+            Me.SetEPCField("SubHeaderCode", 87, 80, MinSubHeaderValue, MaxSubHeaderValue, value)
         End Set
     End Property
 
     ' User bits, 16 bit value
     Public Overloads Property ColorCode() As UShort
         Get
-            ' Bits 79 to 64; the limits 1 and MaxColorCode match MinColorCode and MaxColorCode.
-            Return Me.GetEPCField("ColorCode", 79, 64, 1, Me.MaxColorCode)
+            Return Me.GetEPCField("ColorCode", 79, 64, MinColorCode, MaxColorCode)
         End Get
         Set(ByVal value As UShort)
-            Me.SetEPCField("ColorCode", 79, 64, 1, Me.MaxColorCode, value)
+            Me.SetEPCField("ColorCode", 79, 64, MinColorCode, MaxColorCode, value)
         End Set
     End Property
 

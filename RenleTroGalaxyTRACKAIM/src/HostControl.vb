@@ -295,7 +295,7 @@ Partial Public Class HostControl
                         Case 1 ' the BlockingQueue(Of TagObservation) has content
                         Case 2 ' the ShutdownEvent was signaled
                             mLoopFlag = True
-                        Case &H102 ' WaitHandle.WaitTimeout
+                        Case WaitHandle.WaitTimeout
                             If (IsConnected) Then
                                 ' A timeout while connected sends a status heartbeat. If it fails,
                                 ' the proxy flag drops and the next pass tries to log on again.

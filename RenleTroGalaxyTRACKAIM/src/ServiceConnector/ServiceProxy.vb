@@ -13,7 +13,7 @@ Friend Class ServiceProxy
 
     Private _epServerAddress As System.Uri
     Private _epoServerAddress As System.ServiceModel.EndpointAddress
-    Private mbIsAvailable As Boolean = (False)
+    Private mbIsAvailable As Boolean = False
     Const TcpEndpointName As String = "NetTcpBinding_IGalaxyTRACKData"
 
     Public Function GetIsConnected() As Boolean
@@ -32,7 +32,7 @@ Friend Class ServiceProxy
     ''' </summary>
     Public Function TryGetVersion(ByRef sVersion As String) As Boolean
         Dim bSuccess As Boolean = False
-        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient("NetTcpBinding_IGalaxyTRACKData", _epoServerAddress)
+        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient(TcpEndpointName, _epoServerAddress)
         Try
             sVersion = cProxy.GetVersion()
             bSuccess = True
@@ -51,7 +51,7 @@ Friend Class ServiceProxy
 
     Public Function SetStationStatus(ByVal UpTime As TimeSpan, ByVal IsEnabled As Boolean, ByVal IsRunning As Boolean, ByVal ReaderOnLine As Boolean) As Boolean
         Dim bSuccess As Boolean = False
-        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient("NetTcpBinding_IGalaxyTRACKData", _epoServerAddress)
+        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient(TcpEndpointName, _epoServerAddress)
         Try
             cProxy.SetStationStatus(UpTime, IsEnabled, IsRunning, ReaderOnLine)
             cProxy.Close()
@@ -67,7 +67,7 @@ Friend Class ServiceProxy
 
     Public Function TryLogTagObservation(ByVal Obs As RenleTro.GalaxyTRACK.AIM.TagObservation) As Boolean
         Dim bSuccess As Boolean = False
-        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient("NetTcpBinding_IGalaxyTRACKData", _epoServerAddress)
+        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient(TcpEndpointName, _epoServerAddress)
         Try
             ' A reply with IsError counts as a failure just like a transport exception.
             bSuccess = Not cProxy.LogTagObservation(Obs).IsError
@@ -87,7 +87,7 @@ Friend Class ServiceProxy
     ''' </summary>
     Public Function StationLogOn() As RenleTro.GalaxyTRACK.AIM.StationReply
         Dim bSuccess As Boolean = False
-        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient("NetTcpBinding_IGalaxyTRACKData", _epoServerAddress)
+        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient(TcpEndpointName, _epoServerAddress)
         Dim Reply As RenleTro.GalaxyTRACK.AIM.StationReply = Nothing
         Try
             Reply = cProxy.StationLogOn()
@@ -107,7 +107,7 @@ Friend Class ServiceProxy
     ''' </summary>
     Public Function StationLogOff() As RenleTro.GalaxyTRACK.AIM.StationReply
         Dim bSuccess As Boolean = False
-        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient("NetTcpBinding_IGalaxyTRACKData", _epoServerAddress)
+        Dim cProxy As RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient = New RenleTro.GalaxyTRACK.AIM.GalaxyTRACKDataClient(TcpEndpointName, _epoServerAddress)
         Dim Reply As RenleTro.GalaxyTRACK.AIM.StationReply = Nothing
         Try
             Reply = cProxy.StationLogOff()
