@@ -3,8 +3,6 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Data.SqlClient
 Imports RenleTro.GalaxyTRACK.AIM
-Imports RenleTro.GalaxyAlerts
-Imports RenleTro.GalaxyAlerts.Alerts
 Imports RenleTro.Logger
 Imports RenleTro.RFID
 Imports RenleTro.RFID.ThingMagic
@@ -505,8 +503,6 @@ Public Class frmMain
                 byteImageArray = New Byte(nFileLength) {}
 
                 fs.Read(byteImageArray, 0, nFileLength)
-
-                If (byteImageArray IsNot Nothing) Then ms = New MemoryStream(byteImageArray)
 
                 If (byteImageArray IsNot Nothing) Then ms = New MemoryStream(byteImageArray)
                 If (ms IsNot Nothing) Then pImage = Image.FromStream(ms)

@@ -201,7 +201,7 @@ Public Class frmOptions
                 End If
 
                 If Button IsNot Nothing Then
-                    lblOptionName.Text = Button.Text & Chr(32) & ChrW(61 + 176)
+                    lblOptionName.Text = Button.Text & Chr(32) & ChrW(237)
                 Else
                     lblOptionName.Text = "No Selection!"
                 End If

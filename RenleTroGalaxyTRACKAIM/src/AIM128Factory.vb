@@ -90,8 +90,7 @@ Imports RenleTro.RFID.EPCglobal.TDS
     Return Create(NumBits:=-1, Gen2PC:=Gen2PC, EPCData:=EPCData)
   End Function
 
-  ''' <summary
-  ''' >
+  ''' <summary>
   ''' Convert an array of two-byte values into a concrete class derived
   ''' from the EPCBase class.
   ''' </summary>

@@ -7,7 +7,6 @@ Imports System.Security.Principal
 Imports System.ServiceModel
 
 Imports RenleTro
-Imports RenleTro.TextFormat
 Imports RenleTro.Logger
 Imports RenleTro.Threading
 Imports RenleTro.Utility
